@@ -18,15 +18,15 @@ Partial Class Pharmacy_PhPettyCash
         Dim strDate As String
         Try
             _genFun.CheckSession()
+            _hospSettingDto = _settingsBll.GetHospitalSettings()
+
+            Dim hospitalDto As New HospitalDto
+            Dim hospitalBll As New HospitalBLL()
+            Dim hospitalCriteria As New Criteria
+            hospitalDto = hospitalBll.Retrieve(hospitalCriteria)(0)
+            _decimalCount = Convert.ToDecimal(hospitalDto.HospitalDecimal)
+
             If IsPostBack = False Then
-                _hospSettingDto = _settingsBll.GetHospitalSettings()
-
-                Dim hospitalDto As New HospitalDto
-                Dim hospitalBll As New HospitalBLL()
-                Dim hospitalCriteria As New Criteria
-                hospitalDto = hospitalBll.Retrieve(hospitalCriteria)(0)
-                _decimalCount = Convert.ToDecimal(hospitalDto.HospitalDecimal)
-
                 strDate = _phPettyCashBll.GetWorkDate(Session("PHCode"), Session("HoCode"))
                 _genFun.ConvertToDate(strDate, currentDate, "dd/MM/yyyy")
 
@@ -155,7 +155,7 @@ Partial Class Pharmacy_PhPettyCash
             hidSlno.Value = pettyCashDto.Pcc_Slno
             pettyCashDto.Pcc_Type = ddlMode.SelectedValue
             pettyCashDto.Pcn_Amount = txtAmount.Value
-            pettyCashDto.Pcc_Desc = txtDescription.InnerText.Replace("'", "''")
+            pettyCashDto.Pcc_Desc = txtDescription.InnerText
             pettyCashDto.Pcc_Cancel = "Null"
 
 
@@ -176,7 +176,7 @@ Partial Class Pharmacy_PhPettyCash
         Try
             pettyCashDto.Pcc_Type = ddlMode.SelectedValue
             pettyCashDto.Pcn_Amount = Convert.ToString(Convert.ToDouble(txtAmount.Value))
-            pettyCashDto.Pcc_Desc = txtDescription.Value.Replace("'", "''")
+            pettyCashDto.Pcc_Desc = txtDescription.Value
             pettyCashDto.Cn_Code = Session("PHCounter")
             pettyCashDto.Ou_Code = Session("PHCode")
             pettyCashDto.Pcc_Slno = hidSlno.Value
@@ -197,7 +197,7 @@ Partial Class Pharmacy_PhPettyCash
             applog.US_CODE = Session("UserCode").ToString()
             applog.CREATED_US_CODE = Session("UserCode").ToString()
             applog.apc_mhcode = Session("HoCode").ToString()
-            applog.APC_REASON = hidReason.Value.Replace("'", "''")
+            applog.APC_REASON = hidReason.Value
             hidEdit.Value = "E"
 
             Return _phPettyCashBll.SavePettyCashPharmacy(pettyCashDto, applog, hidEdit.Value)
@@ -231,7 +231,7 @@ Partial Class Pharmacy_PhPettyCash
             applog.US_CODE = Session("UserCode").ToString()
             applog.CREATED_US_CODE = Session("UserCode").ToString()
             applog.apc_mhcode = Session("HoCode").ToString()
-            applog.APC_REASON = hidReason.Value.Replace("'", "''")
+            applog.APC_REASON = hidReason.Value
             hidEdit.Value = "D"
             Return _phPettyCashBll.SavePettyCashPharmacy(pettyCashDto, applog, hidEdit.Value)
         Catch ex As Exception
