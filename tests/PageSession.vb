@@ -4,21 +4,19 @@ Public Class PageSession
     Private ReadOnly _client As New HttpClient(New HttpClientHandler With {.CookieContainer = New CookieContainer()})
     Public Html As String
 
-    Public Function Open(Optional ByVal query As String = "") As String
+    Public Sub Open(Optional ByVal query As String = "")
         Html = _client.GetStringAsync(Url & query).Result
-        Return Html
-    End Function
+    End Sub
 
     ''' <summary>Runs btnAdvSave with the form as it stands, changed by the name/value pairs given.</summary>
-    Public Function Save(ByVal ParamArray changes() As String) As String
+    Public Sub Save(ByVal ParamArray changes() As String)
         Dim form = Fields()
         For i As Integer = 0 To changes.Length - 1 Step 2
             form(changes(i)) = changes(i + 1)
         Next
         form("__EVENTTARGET") = "btnAdvSave"
         Html = _client.PostAsync(Url, New FormUrlEncodedContent(form)).Result.Content.ReadAsStringAsync().Result
-        Return Html
-    End Function
+    End Sub
 
     ''' <summary>The value of an input, the textarea or the select, or the text of a span.</summary>
     Public Function Value(ByVal id As String) As String
