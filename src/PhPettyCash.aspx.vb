@@ -87,13 +87,14 @@ Partial Class Pharmacy_PhPettyCash
 #Region "Control Events"
 
     Protected Sub btnAdvSave_ServerClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnAdvSave.ServerClick
+        Dim amount As Decimal
         Try
             If txtAmount.Value = "" Then
                 _genFun.RunScript(Me, "ShowError('Warning','Please Enter Amount.');")
                 txtAmount.Focus()
                 Exit Sub
             End If
-            If Math.Round(Convert.ToDecimal(txtAmount.Value), 2) = 0 Then
+            If Not Decimal.TryParse(txtAmount.Value, amount) OrElse Math.Round(amount, 2) = 0 Then
                 _genFun.RunScript(Me, "ShowError('Warning','Please Enter Amount.');")
                 txtAmount.Focus()
                 Exit Sub
