@@ -46,15 +46,15 @@ Partial Class Pharmacy_PhPettyCash
 
 #Region "Method"
     Public Sub LoadPhPettyDetails(ByVal pccSlno As String)
-        Dim ds As DataTable = _phPettyCashBll.PettyCashDetailsPharmacy(pccSlno)
-        If ds.Rows.Count > 0 Then
-            ddlMode.SelectedValue = IIf(IsDBNull(ds.Rows(0).Item("Pcc_Type")), "", ds.Rows(0).Item("Pcc_Type").ToString())
-            txtAmount.Value = FormatNumber(IIf(IsDBNull(ds.Rows(0).Item("Pcn_Amount")), 0, ds.Rows(0).Item("Pcn_Amount").ToString()), Convert.ToInt32(_decimalCount))
-            txtDescription.Value = IIf(IsDBNull(ds.Rows(0).Item("Pcc_Desc")), "", ds.Rows(0).Item("Pcc_Desc").ToString())
-            lblDate.InnerText = IIf(IsDBNull(ds.Rows(0).Item("Pcd_Date")), "", ds.Rows(0).Item("Pcd_Date").ToString())
-            lblPettyNo.InnerText = IIf(IsDBNull(ds.Rows(0).Item("Pc_No")), "", ds.Rows(0).Item("Pc_No").ToString())
-            hidSlno.Value = IIf(IsDBNull(ds.Rows(0).Item("Pcc_Slno")), "", ds.Rows(0).Item("Pcc_Slno").ToString())
-            hidCancel.Value = IIf(IsDBNull(ds.Rows(0).Item("Pcc_Cancel")), "", ds.Rows(0).Item("Pcc_Cancel").ToString())
+        Dim details As DataTable = _phPettyCashBll.PettyCashDetailsPharmacy(pccSlno)
+        If details.Rows.Count > 0 Then
+            ddlMode.SelectedValue = IIf(IsDBNull(details.Rows(0).Item("Pcc_Type")), "", details.Rows(0).Item("Pcc_Type").ToString())
+            txtAmount.Value = FormatNumber(IIf(IsDBNull(details.Rows(0).Item("Pcn_Amount")), 0, details.Rows(0).Item("Pcn_Amount").ToString()), Convert.ToInt32(_decimalCount))
+            txtDescription.Value = IIf(IsDBNull(details.Rows(0).Item("Pcc_Desc")), "", details.Rows(0).Item("Pcc_Desc").ToString())
+            lblDate.InnerText = IIf(IsDBNull(details.Rows(0).Item("Pcd_Date")), "", details.Rows(0).Item("Pcd_Date").ToString())
+            lblPettyNo.InnerText = IIf(IsDBNull(details.Rows(0).Item("Pc_No")), "", details.Rows(0).Item("Pc_No").ToString())
+            hidSlno.Value = IIf(IsDBNull(details.Rows(0).Item("Pcc_Slno")), "", details.Rows(0).Item("Pcc_Slno").ToString())
+            hidCancel.Value = IIf(IsDBNull(details.Rows(0).Item("Pcc_Cancel")), "", details.Rows(0).Item("Pcc_Cancel").ToString())
             If hidCancel.Value = "C" Then
                 lblCancel.InnerText = "Cancelled"
                 lblCancel.Visible = True
@@ -78,7 +78,7 @@ Partial Class Pharmacy_PhPettyCash
                 If dayclose > 0 Then
                     hidDayClose.Value = "CL"
                 End If
-                hidBval.Value = ddlMode.SelectedItem.Text.ToUpper() & " " & FormatNumber(txtAmount.Value, Convert.ToInt32(_decimalCount)) & " " & ds.Rows(0).Item("Us_Code").ToString()
+                hidBval.Value = ddlMode.SelectedItem.Text.ToUpper() & " " & FormatNumber(txtAmount.Value, Convert.ToInt32(_decimalCount)) & " " & details.Rows(0).Item("Us_Code").ToString()
             End If
         End If
     End Sub
