@@ -171,7 +171,7 @@ Partial Class Pharmacy_PhPettyCash
         End Try
     End Function
     Private Function UpdatePettyCash() As Boolean
-        Dim dopPettyCashDateTime As DateTime
+        Dim pettyCashDateTime As DateTime
         Dim pettyCashDto As New PhPettyCashDto
         Dim applog As New ApplogDto
         Try
@@ -184,12 +184,12 @@ Partial Class Pharmacy_PhPettyCash
 
             applog.APC_MODULE = "PB"
             applog.APC_DOCNO = lblPettyNo.InnerText
-            If Not _genFun.ConvertToDate(lblDate.InnerText, dopPettyCashDateTime, "dd/MM/yyyy") Then
+            If Not _genFun.ConvertToDate(lblDate.InnerText, pettyCashDateTime, "dd/MM/yyyy") Then
                 RunScript("ShowError('Warning','Invalid Date Format');")
                 txtreason.Focus()
                 Return False
             End If
-            applog.APD_DOCDATE = dopPettyCashDateTime & " " & TimeOfDay.ToString("hh:mm:ss tt")
+            applog.APD_DOCDATE = pettyCashDateTime & " " & TimeOfDay.ToString("hh:mm:ss tt")
             applog.APC_TYPE = "PETTY CASH"
             applog.APC_BEFORE = hidBval.Value
             applog.APC_ACTION = "M"
@@ -209,7 +209,7 @@ Partial Class Pharmacy_PhPettyCash
         End Try
     End Function
     Private Function DeletePettyCash() As Boolean
-        Dim dopPettyCashDateTime As DateTime
+        Dim pettyCashDateTime As DateTime
         Dim pettyCashDto As New PhPettyCashDto
         Dim applog As New ApplogDto
         Try
@@ -219,11 +219,11 @@ Partial Class Pharmacy_PhPettyCash
             applog.APC_MODULE = "PB"
             applog.APC_DOCNO = lblPettyNo.InnerText
 
-            If Not _genFun.ConvertToDate(lblDate.InnerText, dopPettyCashDateTime, "dd/MM/yyyy") Then
+            If Not _genFun.ConvertToDate(lblDate.InnerText, pettyCashDateTime, "dd/MM/yyyy") Then
                 RunScript("ShowError('Warning','Invalid Date Format');")
                 Return False
             End If
-            applog.APD_DOCDATE = dopPettyCashDateTime & " " & TimeOfDay.ToString("hh:mm:ss tt")
+            applog.APD_DOCDATE = pettyCashDateTime & " " & TimeOfDay.ToString("hh:mm:ss tt")
             applog.APC_TYPE = "PETTY CASH"
             applog.APC_BEFORE = hidBval.Value
             applog.APC_ACTION = "C"
