@@ -20,11 +20,11 @@ Partial Class Pharmacy_PhPettyCash
             _genFun.CheckSession()
             _hospSettingDto = _settingsBll.GetHospitalSettings()
 
-            Dim hospitalDto As New HospitalDto
+            Dim hospitalDto As HospitalDto
             Dim hospitalBll As New HospitalBLL()
             Dim hospitalCriteria As New Criteria
             hospitalDto = hospitalBll.Retrieve(hospitalCriteria)(0)
-            _decimalCount = Convert.ToDecimal(hospitalDto.HospitalDecimal)
+            _decimalCount = hospitalDto.HospitalDecimal
 
             If IsPostBack = False Then
                 strDate = _phPettyCashBll.GetWorkDate(Session("PHCode"), Session("HoCode"))
